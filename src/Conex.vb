@@ -16,7 +16,7 @@ Module Conex
     Public IdVersion As String
     Public VerGPago As String
     Public Txt_Conex As String
-    Public Dir_LogoEmp As String = Application.StartupPath & "\Logo Empresa.jpg"
+    Public Dir_LogoEmp As String = IO.Path.Combine(Application.StartupPath, "Logo Empresa.jpg")
     ''' <summary>
     ''' Each call replaces cnn with a new connection built from ConxSQL. On failure it shows the
     ''' error and returns False.

@@ -59,6 +59,7 @@ Module Reportes
             Dim Nomina As String = DesNom_F
             Dim RutaSave As String = Ruta_F
             '''''''''''''' Creando el reporte
+            FuentesMono.Registrar()
             Dim pdfDocument As PdfSharp.Pdf.PdfDocument = New PdfSharp.Pdf.PdfDocument()
 
             Dim pageAdd As PdfSharp.Pdf.PdfPage
@@ -77,7 +78,7 @@ Module Reportes
 
             ''''Logo empresa
             Dim imageLogo As Image = Image.FromFile(Conex.Dir_LogoEmp)
-            Dim imagenPDF As PdfSharp.Drawing.XImage = New Bitmap(imageLogo)
+            Dim imagenPDF As PdfSharp.Drawing.XImage = PdfSharp.Drawing.XImage.FromFile(Conex.Dir_LogoEmp)
             Dim altoFoto As Integer = Math.Floor(imagenPDF.Height / imagenPDF.Width * 100)
             Dim anchoFoto As Integer = Math.Floor(imagenPDF.Width / imagenPDF.Height * 100)
 
@@ -119,7 +120,7 @@ Module Reportes
             rc = New PdfSharp.Drawing.XRect(15, heigth + 10, 585, 20)
             pdfdraw.DrawString(Car_D, New PdfSharp.Drawing.XFont("Verdana", 8, PdfSharp.Drawing.XFontStyle.Bold), PdfSharp.Drawing.XBrushes.Black, rc, PdfSharp.Drawing.XStringFormat.TopLeft)
 
-            Dim lapiz As PdfSharp.Drawing.XPen = New Pen(Drawing.Color.Black, 1.0F)
+            Dim lapiz As PdfSharp.Drawing.XPen = New PdfSharp.Drawing.XPen(PdfSharp.Drawing.XColors.Black, 1)
             pdfdraw.DrawLine(lapiz, 15, heigth + 20, 597, heigth + 20) 'Linea de la ficha de Empleado
 
 
@@ -195,7 +196,7 @@ Module Reportes
             rc = New PdfSharp.Drawing.XRect(-100, heigth, widht, height)
             pdfdraw.DrawString("Deducciones", Font, PdfSharp.Drawing.XBrushes.Black, rc, textformat)
 
-            lapiz = New Pen(Drawing.Color.Black, 1.0F)
+            lapiz = New PdfSharp.Drawing.XPen(PdfSharp.Drawing.XColors.Black, 1)
             pdfdraw.DrawLine(lapiz, 15, heigth + 10, 597, heigth + 10) 'Linea del encabezado de la nomina
 
             Dim heig As Integer = heigth + 15
@@ -288,13 +289,13 @@ Module Reportes
                     rc = New PdfSharp.Drawing.XRect(-100, heigth, widht, height)
                     pdfdraw.DrawString("Deducciones", Font, PdfSharp.Drawing.XBrushes.Black, rc, textformat)
 
-                    lapiz = New Pen(Drawing.Color.Black, 1.0F)
+                    lapiz = New PdfSharp.Drawing.XPen(PdfSharp.Drawing.XColors.Black, 1)
                     pdfdraw.DrawLine(lapiz, 15, heigth + 10, 597, heigth + 10)
                 End If
 
             Next
 
-            lapiz = New Pen(Drawing.Color.Black, 1.0F)
+            lapiz = New PdfSharp.Drawing.XPen(PdfSharp.Drawing.XColors.Black, 1)
             pdfdraw.DrawLine(lapiz, 15, heig + 5, 597, heig + 5)
 
             'Total Asignacion
@@ -327,7 +328,7 @@ Module Reportes
             rc = New PdfSharp.Drawing.XRect(left, park, widht, height)
             pdfdraw.DrawString("Firma", New PdfSharp.Drawing.XFont("Verdana", 8, PdfSharp.Drawing.XFontStyle.Regular), PdfSharp.Drawing.XBrushes.Black, rc, PdfSharp.Drawing.XStringFormat.TopLeft)
 
-            lapiz = New Pen(Drawing.Color.Black, 1.0F)
+            lapiz = New PdfSharp.Drawing.XPen(PdfSharp.Drawing.XColors.Black, 1)
             pdfdraw.DrawLine(lapiz, left, park + 10, left + 200, park + 10) 'Linea de la Firma del Empleado
 
             rc = New PdfSharp.Drawing.XRect(left + 250, park, widht, height)
