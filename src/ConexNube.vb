@@ -186,7 +186,7 @@ Module ConexNube
                     @Pais,
                     @Represent,
                     NOW(),0,0);"
-        Dim ActCliente = "UPDATE DMXCLIENT SET Descrip=@Descrip,Direc=@Direc,Ciudad=@Ciudad,Estado=@Estado,Pais=@Pais,Telf=@Telf,TelCel=@TelCel,Email=@Email,Represent=@Represent WHERE ID_Client = @IdFiscal;"
+        Dim ActCliente = "UPDATE DMXCLIENT SET Descrip=@Descrip,Direc=@Direc,Ciudad=@Ciudad,Estado=@Estado,Pais=@Pais,Telf=@Telf,TelCel=@TelCel,Email=@Email,Represent=@Represent WHERE ID_Client = @ID_Client;"
         ' New clients start with EsCanal=0 and Status=0.
         If ExisteCli = 0 Then
             SQLString = InsertarCliente

@@ -19,10 +19,11 @@ Module Email_Installer
     ''' </summary>
     Public Function Enviar_Correo(ByVal Para As String, ByVal CC As String, ByVal CCO As String, ByVal Asunto As String, ByVal Cuerpo As String, ByVal Adjunto As String) As String
         Try
-            Using Correo As New MailMessage(My.Settings.EmailRemitente, Para, Asunto, Cuerpo)
+            ' The attachments are disposed on their own: Mono's MailMessage.Dispose leaves their files open.
+            Using Correo As New MailMessage(My.Settings.EmailRemitente, Para, Asunto, Cuerpo), Adjuntos As AttachmentCollection = Correo.Attachments
                 If CC <> "" Then Correo.CC.Add(CC)
                 If CCO <> "" Then Correo.Bcc.Add(CCO)
-                If Adjunto <> "" Then Correo.Attachments.Add(New Attachment(Adjunto))
+                If Adjunto <> "" Then Adjuntos.Add(New Attachment(Adjunto))
                 Using Cliente As New SmtpClient(My.Settings.EmailServidor, My.Settings.EmailPuerto)
                     Cliente.EnableSsl = My.Settings.EmailSSL
                     If My.Settings.EmailUsuario <> "" Then

@@ -441,7 +441,7 @@ Public Class Form1
         If DataEmp.Rows.Count > 0 Then
             ' The current cell is moved off Sel so that no checkbox is left being edited while
             ' every row's value is overwritten.
-            DataEmp.CurrentCell = DataEmp("Ficha", DataEmp.CurrentRow.Index)
+            DataEmp.CurrentCell = DataEmp("FICHA", DataEmp.CurrentRow.Index)
             If CheckBox1.Checked = True Then
                 For i = 0 To DataEmp.RowCount - 1 Step 1
                     DataEmp.Rows(i).Cells("Sel").Value = True

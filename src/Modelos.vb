@@ -197,7 +197,7 @@ FROM swnomtip WHERE CODTIP <> '999999'")
     ''' <summary>
     ''' Unlike the other queries, this one shows no message box when it fails.
     ''' </summary>
-    Public Function MostrarNominasMDT(ByRef BD_Nom_F As String, ByVal CodNom_F As String, ByVal Ficha_F As String, ByVal Resp_F As String) As DataTable
+    Public Function MostrarNominasMDT(ByRef BD_Nom_F As String, ByVal CodNom_F As String, ByVal Ficha_F As String, ByRef Resp_F As String) As DataTable
         Dim FiltroCodNom As String = ""
         Dim FiltroFicha As String = ""
         If CodNom_F <> "" Then FiltroCodNom = "AND CODNOM=@CodNom "

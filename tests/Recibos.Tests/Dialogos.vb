@@ -5,7 +5,11 @@ Imports System.Reflection
 ''' their texts, so that no test waits on one.
 ''' </summary>
 Module Dialogos
-    Function Cerrando(ByVal Accion As Action) As List(Of String)
+    ''' <summary>
+    ''' Runs Accion; a dialog with a button whose text is Boton is answered with it, any other is
+    ''' closed.
+    ''' </summary>
+    Function Cerrando(ByVal Accion As Action, Optional ByVal Boton As String = Nothing) As List(Of String)
         Dim Textos As New List(Of String)
         Dim Reloj As New Timer With {.Interval = 100}
         AddHandler Reloj.Tick,
@@ -14,7 +18,8 @@ Module Dialogos
                     If Ventana.Modal Then
                         Dim Campo As FieldInfo = Ventana.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                         Textos.Add(If(Campo Is Nothing, Ventana.Text, CStr(Campo.GetValue(Ventana))))
-                        Ventana.Close()
+                        Dim Respuesta As Button = Ventana.Controls.OfType(Of Button).FirstOrDefault(Function(B) B.Text = Boton)
+                        If Respuesta Is Nothing Then Ventana.Close() Else Respuesta.PerformClick()
                     End If
                 Next
             End Sub

@@ -1,0 +1,33 @@
+Imports Recibos
+Imports UglyToad.PdfPig
+
+Public Class ReporteTests
+    Public Sub New()
+        Preparar()
+        DTE = MostrarSWNOMPAR()
+    End Sub
+
+    <Fact>
+    Public Sub ReciboDeDosPaginasLlevaNombreTotalesYMontoEnLetras()
+        Dim Mensaje As String = ""
+        Dim Conceptos As DataTable = MostrarNominasMDT(Base, "3", "00001", Mensaje)
+        Dim Ruta As String = IO.Path.Combine(IO.Path.GetTempPath, "Nom_3_Ficha_00001.pdf")
+        Assert.Equal("Reporte Creado", CrearReportReciboNom(Conceptos, "3", "00001", Ruta, "QUINCENA", Base))
+        ' 1200 + 60 (bono) + 55 lines of 13.50 to 67.50 = 3487.50; 48 + 6 + 12 deducted.
+        Using Documento As PdfDocument = PdfDocument.Open(Ruta)
+            Assert.Equal(2, Documento.NumberOfPages)
+            Dim Texto As String = String.Concat(Documento.GetPages.Select(Function(P) P.Text)).Replace(" ", "")
+            For Each Esperado In {"PEREZANAMARIA", "3,487.50", "66.00", "3,421.50", "TRESMILCUATROCIENTOSVEINTIUNOCON50/100", "HORASEXTRASDELTURNO55"}
+                Assert.Contains(Esperado, Texto)
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SinDatosDeEmpresaDevuelveError()
+        DTE = New DataTable
+        Dim Mensaje As String = ""
+        Dim Resultado As String = CrearReportReciboNom(MostrarNominasMDT(Base, "4", "00001", Mensaje), "4", "00001", IO.Path.Combine(IO.Path.GetTempPath, "x.pdf"), "VACACIONES", Base)
+        Assert.StartsWith("Error|", Resultado)
+    End Sub
+End Class
