@@ -265,6 +265,8 @@ Module Reportes
                 ' happens when heig reaches 760.
                 If heig > 750 And heig < 800 Then
                     heig = 80
+                    ' The new page's column headers go just above its first row, as on page one.
+                    heigth = heig - 15
                     Dim pageAdd_1 As PdfSharp.Pdf.PdfPage
                     pageAdd_1 = pdfDocument.AddPage()
                     pageAdd_1.Size = PdfSharp.PageSize.Letter

@@ -10,6 +10,26 @@ Public Class EmailTests
     End Sub
 
     <Fact>
+    Public Sub Form5GuardaLaConfiguracionConLaClaveEncriptada()
+        Dim Pantalla As New Form5
+        Pantalla.Show()
+        Pantalla.TextBox1.Text = "smtp.example.com"
+        Pantalla.TextBox2.Text = "587"
+        Pantalla.TextBox3.Text = "recibos"
+        Pantalla.TextBox4.Text = "secreta"
+        Pantalla.CheckBox1.Checked = True
+        Pantalla.TextBox5.Text = "recibos@example.com"
+        Pantalla.Button1.PerformClick()
+        Global.Recibos.My.Settings.Reload()
+        Assert.Equal({"smtp.example.com", "587", "recibos", "True"}, {Global.Recibos.My.Settings.EmailServidor, Global.Recibos.My.Settings.EmailPuerto.ToString, Global.Recibos.My.Settings.EmailUsuario, Global.Recibos.My.Settings.EmailSSL.ToString})
+        Assert.NotEqual("secreta", Global.Recibos.My.Settings.EmailClave)
+        Dim Otra As New Form5
+        Otra.Show()
+        Assert.Equal("secreta", Otra.TextBox4.Text)
+        Otra.Close()
+    End Sub
+
+    <Fact>
     Public Sub ReciboLlegaAlBuzonConSuPdf()
         ConfigurarCorreo(2525)
         Dim Antes As Integer = Buzon.Length

@@ -17,6 +17,9 @@ Public Class ReporteTests
         Using Documento As PdfDocument = PdfDocument.Open(Ruta)
             Assert.Equal(2, Documento.NumberOfPages)
             Dim Texto As String = String.Concat(Documento.GetPages.Select(Function(P) P.Text)).Replace(" ", "")
+            ' On the second page the column headers stand above its first row.
+            Dim Palabras = Documento.GetPage(2).GetWords()
+            Assert.True(Palabras.First(Function(P) P.Text = "Concepto").BoundingBox.Bottom > Palabras.First(Function(P) P.Text = "H047").BoundingBox.Top)
             For Each Esperado In {"PEREZANAMARIA", "3,487.50", "66.00", "3,421.50", "TRESMILCUATROCIENTOSVEINTIUNOCON50/100", "HORASEXTRASDELTURNO55"}
                 Assert.Contains(Esperado, Texto)
             Next
