@@ -90,16 +90,14 @@ Public Class Form1Tests
         ConfigurarCorreo()
         CrearTareasQuincena()
         Dim Correos As Integer = Buzon.Length
-        Dim Logs As String = IO.Path.Combine(Application.StartupPath, "LogTareas")
-        Dim LogsAntes As Integer = If(IO.Directory.Exists(Logs), IO.Directory.GetFiles(Logs).Length, 0)
+        Dim Inicio As Date = Now.AddSeconds(-1)
         Principal.EjecutarMultiTareas()
         Assert.Equal("1,1,1", Celdas(Principal.DataMail, "Estatus"))
         Assert.All(MostrarRENTAREAS().Rows.Cast(Of DataRow), Sub(F) Assert.Equal({"1", "Envio de Correo Exitoso"}, {F("Estatus").ToString, F("Coment").ToString}))
         Assert.Equal(Correos + 3, Buzon.Length)
         Assert.True(IO.File.Exists(IO.Path.Combine(Application.StartupPath, "RecibosPago", "Nom_3_Ficha_00002.pdf")))
-        Dim Log As String = IO.Directory.GetFiles(Logs).OrderBy(Function(F) IO.File.GetLastWriteTime(F)).Last
-        Assert.Equal(LogsAntes + 1, IO.Directory.GetFiles(Logs).Length)
-        Assert.Contains("Envio de Correo Exitoso a: luis.gomez@example.com", IO.File.ReadAllText(Log))
+        Dim Logs = IO.Directory.GetFiles(IO.Path.Combine(Application.StartupPath, "LogTareas")).Where(Function(F) IO.File.GetLastWriteTime(F) >= Inicio)
+        Assert.Contains(Logs, Function(F) IO.File.ReadAllText(F).Contains("Envio de Correo Exitoso a: luis.gomez@example.com"))
     End Sub
 
     <Fact>

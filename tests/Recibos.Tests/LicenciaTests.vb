@@ -49,6 +49,13 @@ Public Class LicenciaTests
     End Sub
 
     <Fact>
+    Public Sub FechaDelServidorYSinServidorLaDelPC()
+        Assert.InRange(VerFechaSaint(), Now.AddMinutes(-1), Now.AddMinutes(1))
+        ConxSQL = Cadena.Replace(Clave, "mala")
+        Assert.InRange(VerFechaSaint(), Now.AddSeconds(-5), Now)
+    End Sub
+
+    <Fact>
     Public Sub PantallaDeLicenciaMuestraElEstado()
         Dim Pantalla As New Form3
         Cerrando(Sub() Pantalla.Show())
