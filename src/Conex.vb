@@ -6,8 +6,8 @@ Module Conex
     Public cnn As New SqlClient.SqlConnection
     Public ConxSQL As String = My.Settings.ConxSQL
     Public conx As String
-    Public Directorio As String = "C:\SOLDANEX"
-    Public Dir_ConexApp As String = Directorio & "\ConexAppNom.dll"
+    Public Directorio As String = "C:/SOLDANEX"
+    Public Dir_ConexApp As String = Directorio & "/ConexAppNom.dll"
     Public PaisAct As String
     ''' <summary>
     ''' Limited to 10 characters to fit RENINSTAL.CodEsta VARCHAR(10).

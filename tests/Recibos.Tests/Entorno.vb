@@ -2,8 +2,8 @@ Imports MySql.Data.MySqlClient
 Imports Recibos
 
 ''' <summary>
-''' Points the program at the stand-ins of stubs/ (started by stubs/start) and at a profiles file
-''' of the tests' own.
+''' Points the program at the stand-ins of stubs/ (started by stubs/start); the profiles file is
+''' the program's own.
 ''' </summary>
 Module Entorno
     Public Const Clave As String = "Recibos2026"
@@ -23,10 +23,10 @@ Module Entorno
     ''' A new, empty profiles file and the sample company's connection.
     ''' </summary>
     Sub Preparar()
-        Conex.Directorio = IO.Path.Combine(IO.Path.GetTempPath, "RecibosPruebas")
-        Conex.Dir_ConexApp = IO.Path.Combine(Conex.Directorio, "ConexAppNom.dll")
         If IO.File.Exists(Conex.Dir_ConexApp) Then IO.File.Delete(Conex.Dir_ConexApp)
         CrearDirectorios()
+        ' The program reads back the file it has just made, or no job after Conexión can run.
+        Assert.NotNull(MostrarConexiones())
         Conex.ConxSQL = Cadena
         Conex.Dir_LogoEmp = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Logo Empresa.jpg")
         Conex.IdVersion = "1.0.2"

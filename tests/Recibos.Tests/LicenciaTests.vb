@@ -43,7 +43,11 @@ Public Class LicenciaTests
     Public Sub RespuestaDelServicioLlenaLosDatosYUnRechazoLosVacia()
         Assert.True(ApiSaintWeb.LeerRespuesta("{""Rif"":""J-1"",""DescripEmp"":""Empresa"",""DirecEmp"":""Calle 1"",""Telefono"":""0212"",""Email"":""a@example.com"",""FechaVenc"":""2030-01-31""}"))
         Assert.Equal({"J-1", "Empresa", "Calle 1", "0212", "a@example.com", "2030-01-31"}, {Api_Rif, Api_DescripEmp, Api_DirecEmp, Api_Telefono, Api_Email, Api_FechaVenc})
+        ' The refusal comes from the licence stand-in, reached through the program's App.config.
+        Dim Registro As String = IO.Path.Combine(Repo, "stubs", ".run", "licencia.log")
+        Dim Antes As Integer = IO.File.ReadAllLines(Registro).Length
         Assert.False(ConsultarLicencia())
+        Assert.Contains("serial=" & Serial, IO.File.ReadAllLines(Registro).Skip(Antes).FirstOrDefault)
         Assert.Equal({"", "", "", "", "", ""}, {Api_Rif, Api_DescripEmp, Api_DirecEmp, Api_Telefono, Api_Email, Api_FechaVenc})
         Assert.Equal(0, DiasLicApi())
     End Sub
