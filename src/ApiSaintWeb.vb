@@ -23,7 +23,9 @@ Module ApiSaintWeb
         Dim Respuesta As String = ""
         Try
             Dim Par As DataTable = MostrarSWNOMPAR()
-            Respuesta = New ServicioSaint.ServiceClient().GetLicenseBySerial(Par.Rows(0)("LICSERIAL").ToString, Par.Rows(0)("LICKEY").ToString)
+            ' Off the UI thread: under Mono a call made there now and then waits out the send timeout
+            ' (a minute) and counts as refused.
+            Respuesta = Threading.Tasks.Task.Run(Function() New ServicioSaint.ServiceClient().GetLicenseBySerial(Par.Rows(0)("LICSERIAL").ToString, Par.Rows(0)("LICKEY").ToString)).Result
         Catch ex As Exception
         End Try
         Return LeerRespuesta(Respuesta)
