@@ -453,7 +453,8 @@ Module Conex
                   INSERT (CodEsta,IP,EsServidor,Estatus) VALUES (@NOMESTA,@IP,@ESSERVID,'0');"
         Dim sqlCcta As New SqlClient.SqlCommand(consulta, cnn)
         sqlCcta.Parameters.AddWithValue("@Estacion", If(Estacion, ""))
-        sqlCcta.Parameters.AddWithValue("@NomServidor", If(NomServ, ""))
+        ' Cut as Estacion is, so the server's own station is found to be the server.
+        sqlCcta.Parameters.AddWithValue("@NomServidor", Trim(Mid(If(NomServ, ""), 1, 10)))
         sqlCcta.Parameters.AddWithValue("@IP", If(MiIp(), ""))
 
         Try
@@ -487,6 +488,8 @@ Module Conex
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error al Mostrar Instal", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return Nothing
+        Finally
+            If cnn.State = ConnectionState.Open Then cnn.Close()
         End Try
 
     End Function
@@ -508,6 +511,8 @@ Module Conex
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error al Mostrar SWNOMPAR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return Nothing
+        Finally
+            If cnn.State = ConnectionState.Open Then cnn.Close()
         End Try
     End Function
 
@@ -579,6 +584,7 @@ Module Conex
                     Else
                         CadenaNom = Nothing
                     End If
+                    conn.Close()
                 End If
             Else
                 CadenaNom = Nothing

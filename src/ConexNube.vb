@@ -38,7 +38,8 @@ Module ConexNube
             CmdMysql = New MySqlCommand("SELECT * FROM DMXCLIENT WHERE ID_Client=@ID_Client AND EsCanal=1 AND Status=1")
             CmdMysql.Parameters.AddWithValue("@ID_Client", ID_Client_F)
             CmdMysql.Connection = cnnMysql
-            Dim ExisteCliente As Integer = CmdMysql.ExecuteNonQuery
+            ' ExecuteScalar gives Nothing when no row matches.
+            Dim ExisteCliente As Integer = If(CmdMysql.ExecuteScalar Is Nothing, 0, 1)
             If ExisteCliente <> 0 Then
                 Form2.ProgressBar2.Value = 40
                 Using dt As New DataTable()
@@ -51,10 +52,15 @@ Module ConexNube
                     End Using
                 End Using
             End If
+            Form2.ProgressBar2.Visible = False
             Return Nothing
         Catch ex As Exception
             Form2.ProgressBar2.Visible = False
             Return Nothing
+        Finally
+            If cnnMysql.State = ConnectionState.Open Then
+                cnnMysql.Close()
+            End If
         End Try
     End Function
 

@@ -746,7 +746,7 @@ Public Class Form1
             Dim RutaLogs = Application.StartupPath & "\LogTareas\"
             My.Computer.FileSystem.CreateDirectory(RutaLogs)
             ' One file is written per save, named down to the second.
-            Dim Arhivonom = "Ult_Tarea_" & Format(Now, "dd-MM-yyyy_hh-mm-ss") & ".txt"
+            Dim Arhivonom = "Ult_Tarea_" & Format(Now, "dd-MM-yyyy_HH-mm-ss") & ".txt"
 
 
             Dim Archivo As String = RutaLogs & Arhivonom
@@ -760,10 +760,11 @@ Public Class Form1
     End Sub
 
     Private Sub BackgroundWorker1_DoWork(sender As Object, e As DoWorkEventArgs) Handles BackgroundWorker1.DoWork
+        ' The tasks change the grid and the log box, so they run on the form's own thread.
         If SelEjec = "Todo" Then
-            EjecutarMultiTareas()
+            Invoke(New MethodInvoker(AddressOf EjecutarMultiTareas))
         ElseIf SelEjec = "Seleccion" Then
-            EjecutarTareaUnica()
+            Invoke(New MethodInvoker(AddressOf EjecutarTareaUnica))
         End If
     End Sub
 

@@ -86,6 +86,7 @@ Module Reportes
             Dim rcLogo As PdfSharp.Drawing.XRect = New PdfSharp.Drawing.XRect(15.0, 10, 150, 120)
             Dim rc As PdfSharp.Drawing.XRect
             pdfdraw.DrawImage(imagenPDF, rcLogo)
+            imageLogo.Dispose()
 
             'DATOS EMPRESA
             Dim heigth As Integer = 0
@@ -296,6 +297,15 @@ Module Reportes
                 End If
 
             Next
+
+            ' The totals and the signature block reach 325 points below the last row; when that
+            ' passes the page's 792, they go on a new page.
+            If heig + 325 > 792 Then
+                heig = 80
+                Dim pageAdd_2 As PdfSharp.Pdf.PdfPage = pdfDocument.AddPage()
+                pageAdd_2.Size = PdfSharp.PageSize.Letter
+                pdfdraw = PdfSharp.Drawing.XGraphics.FromPdfPage(pageAdd_2)
+            End If
 
             lapiz = New PdfSharp.Drawing.XPen(PdfSharp.Drawing.XColors.Black, 1)
             pdfdraw.DrawLine(lapiz, 15, heig + 5, 597, heig + 5)

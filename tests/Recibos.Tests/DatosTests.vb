@@ -113,7 +113,8 @@ Public Class DatosTests
         Sql("DELETE FROM RENINSTAL")
         InsertarRegInstal()
         Dim Instal As DataRow = MostrarInstal().Rows(0)
-        Assert.Equal({Estacion, MiIp(), "0", If(NombreServSQL() = Estacion, "1", "0")},
+        ' The SQL Server stand-in runs on this machine, so this station is the server.
+        Assert.Equal({Estacion, MiIp(), "0", "1"},
                      {Instal("CodEsta"), Instal("IP"), Instal("Estatus").ToString, Instal("EsServidor").ToString})
         Assert.Equal(Environment.MachineName, NombreServSQL())
         InsertarRegInstal()

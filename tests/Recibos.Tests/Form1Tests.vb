@@ -91,7 +91,13 @@ Public Class Form1Tests
         CrearTareasQuincena()
         Dim Correos As Integer = Buzon.Length
         Dim Inicio As Date = Now.AddSeconds(-1)
-        Principal.EjecutarMultiTareas()
+        ' On screen, as the user runs it; its Load holds the checks that these tests begin behind.
+        GetType(Form).GetEvent("Load").RemoveEventHandler(Principal, [Delegate].CreateDelegate(GetType(EventHandler), Principal, "Form1_Load"))
+        Principal.Show()
+        Cerrando(Sub() Pulsar("Button3_Click"), "Todo")
+        Do While Principal.BackgroundWorker1.IsBusy
+            Application.DoEvents()
+        Loop
         Assert.Equal("1,1,1", Celdas(Principal.DataMail, "Estatus"))
         Assert.All(MostrarRENTAREAS().Rows.Cast(Of DataRow), Sub(F) Assert.Equal({"1", "Envio de Correo Exitoso"}, {F("Estatus").ToString, F("Coment").ToString}))
         Assert.Equal(Correos + 3, Buzon.Length)

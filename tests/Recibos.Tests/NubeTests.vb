@@ -12,8 +12,7 @@ Public Class NubeTests
     <Fact>
     Public Sub CanalSeEncuentraPorSuId()
         Assert.Equal("Canal de Prueba", MostrarClieNube("CANAL01").Rows(0)("Descrip"))
-        Dim Otro As DataTable = MostrarClieNube("NOEXISTE")
-        Assert.True(Otro Is Nothing OrElse Otro.Rows.Count = 0)
+        Assert.Null(MostrarClieNube("NOEXISTE"))
     End Sub
 
     <Fact>

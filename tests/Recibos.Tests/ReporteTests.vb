@@ -27,6 +27,22 @@ Public Class ReporteTests
     End Sub
 
     <Fact>
+    Public Sub TreintaConceptosDejanTotalesYFirmaDentroDeLaPagina()
+        Dim Mensaje As String = ""
+        Dim Conceptos As DataTable = MostrarNominasMDT(Base, "3", "00001", Mensaje)
+        For i As Integer = Conceptos.Rows.Count - 1 To 30 Step -1
+            Conceptos.Rows.RemoveAt(i)
+        Next
+        Dim Ruta As String = IO.Path.Combine(IO.Path.GetTempPath, "Nom_3_Ficha_00001_30.pdf")
+        Assert.Equal("Reporte Creado", CrearReportReciboNom(Conceptos, "3", "00001", Ruta, "QUINCENA", Base))
+        Using Documento As PdfDocument = PdfDocument.Open(Ruta)
+            Dim Palabras = Documento.GetPages.SelectMany(Function(P) P.GetWords).ToList
+            Assert.Contains(Palabras, Function(P) P.Text = "HUELLA")
+            Assert.All(Palabras, Sub(P) Assert.True(P.BoundingBox.Bottom >= 0, P.Text))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SinDatosDeEmpresaDevuelveError()
         DTE = New DataTable
         Dim Mensaje As String = ""
