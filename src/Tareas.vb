@@ -91,15 +91,15 @@ Module Tareas
                 miComando.Parameters.Clear()
                 ' Values are sent as text and SQL Server converts them to the column types. A null
                 ' cell arrives as an empty string.
-                miComando.Parameters.AddWithValue("@CodNom", Convert.ToString(DR("CodNom").ToString))
-                miComando.Parameters.AddWithValue("@Ficha", Convert.ToString(DR("Ficha").ToString))
-                miComando.Parameters.AddWithValue("@ApeNom", Convert.ToString(DR("ApeNom").ToString))
-                miComando.Parameters.AddWithValue("@Email", Convert.ToString(DR("Email").ToString))
-                miComando.Parameters.AddWithValue("@DesBD", Convert.ToString(DR("DesBD").ToString))
-                miComando.Parameters.AddWithValue("@Ruta1", Convert.ToString(DR("Ruta1").ToString))
-                miComando.Parameters.AddWithValue("@Estatus", Convert.ToString(DR("Estatus").ToString))
-                miComando.Parameters.AddWithValue("@Coment", Convert.ToString(DR("Coment").ToString))
-                miComando.Parameters.AddWithValue("@DesNom", Convert.ToString(DR("DesNom").ToString))
+                miComando.Parameters.AddWithValue("@CodNom", DR("CodNom").ToString)
+                miComando.Parameters.AddWithValue("@Ficha", DR("Ficha").ToString)
+                miComando.Parameters.AddWithValue("@ApeNom", DR("ApeNom").ToString)
+                miComando.Parameters.AddWithValue("@Email", DR("Email").ToString)
+                miComando.Parameters.AddWithValue("@DesBD", DR("DesBD").ToString)
+                miComando.Parameters.AddWithValue("@Ruta1", DR("Ruta1").ToString)
+                miComando.Parameters.AddWithValue("@Estatus", DR("Estatus").ToString)
+                miComando.Parameters.AddWithValue("@Coment", DR("Coment").ToString)
+                miComando.Parameters.AddWithValue("@DesNom", DR("DesNom").ToString)
                 miComando.ExecuteNonQuery()
             Next
         Catch ex As Exception
@@ -133,13 +133,13 @@ Module Tareas
     ''' Returns a message instead of showing one. Any code other than 1 to 4 is still stored but
     ''' gets no label. That includes the table default 0.
     ''' </summary>
-    Public Function CambiarStatusTarea(ByRef CodTerea_F As String, ByVal Estatus_F As String) As String
+    Public Function CambiarStatusTarea(ByRef CodTarea_F As String, ByVal Estatus_F As String) As String
         Dim Mensaje As String
         Conexion()
         Dim sql As String = "UPDATE RENTAREAS SET Estatus=@Estatus WHERE CodTarea=@CodTarea;"
         Dim miComando As SqlCommand = New SqlCommand(sql, cnn)
         miComando.Parameters.AddWithValue("@Estatus", If(Estatus_F, ""))
-        miComando.Parameters.AddWithValue("@CodTarea", If(CodTerea_F, ""))
+        miComando.Parameters.AddWithValue("@CodTarea", If(CodTarea_F, ""))
         Try
             miComando.ExecuteNonQuery()
             Dim TextoEstatus As String = ""
@@ -161,13 +161,13 @@ Module Tareas
     ''' <summary>
     ''' Returns Nothing on success and the error text on failure.
     ''' </summary>
-    Public Function CambiarComentTarea(ByRef CodTerea_F As String, ByVal Comentario_F As String) As String
+    Public Function CambiarComentTarea(ByRef CodTarea_F As String, ByVal Comentario_F As String) As String
         Dim Mensaje As String
         Conexion()
         Dim sql As String = "UPDATE RENTAREAS SET Coment=@Coment WHERE CodTarea=@CodTarea;"
         Dim miComando As SqlCommand = New SqlCommand(sql, cnn)
         miComando.Parameters.AddWithValue("@Coment", If(Comentario_F, ""))
-        miComando.Parameters.AddWithValue("@CodTarea", If(CodTerea_F, ""))
+        miComando.Parameters.AddWithValue("@CodTarea", If(CodTarea_F, ""))
         Try
             miComando.ExecuteNonQuery()
             Mensaje = Nothing
