@@ -180,7 +180,7 @@ Public Class Form1
         MultiNom.Columns("DFECHAPAGO").DefaultCellStyle.Format = "dd/MM/yyyy"
         'Id header filtro grid
         For Each column As DataGridViewColumn In MultiNom.Columns
-            Dim ColName = column.Name.ToString
+            Dim ColName = column.Name
             If ColName = "CODNOM" Or ColName = "DESCRIP" Or ColName = "DPERIODO_INI" Or ColName = "DPERIODO_FIN" Or ColName = "DFECHAPAGO" Then
                 column.Visible = True
             Else
@@ -226,7 +226,7 @@ Public Class Form1
         DataEmp.Columns("EMAIL").HeaderText = "Email"
         'Id header filtro grid emp
         For Each column As DataGridViewColumn In DataEmp.Columns
-            Dim ColName = column.Name.ToString
+            Dim ColName = column.Name
             If ColName = "FICHA" Or ColName = "APENOM" Or ColName = "EMAIL" Or ColName = "Sel" Then
                 column.Visible = True
                 column.ReadOnly = True
@@ -251,7 +251,7 @@ Public Class Form1
         DataMail.Columns("Email").HeaderText = "Email"
         'Id header filtro grid DataMail
         For Each column As DataGridViewColumn In DataMail.Columns
-            Dim ColName = column.Name.ToString
+            Dim ColName = column.Name
             ' CodTarea, Estatus and DesBD are hidden rather than removed, because the run and
             ' delete code reads them from the cells.
             If ColName = "CodNom" Or ColName = "Ficha" Or ColName = "ApeNom" Or ColName = "Email" Or ColName = "DesNom" Or ColName = "Stat" Then
@@ -314,18 +314,18 @@ Public Class Form1
             ' Stat is an unbound column, so its images are lost whenever DataSource is rebound.
             ' They are set again here from Estatus. A status outside 0 to 4 leaves the cell
             ' without an icon.
-            For Each col As DataGridViewRow In DataMail.Rows
-                Dim IDCampo As String = col.Cells("Estatus").FormattedValue
+            For Each fila As DataGridViewRow In DataMail.Rows
+                Dim IDCampo As String = fila.Cells("Estatus").FormattedValue
                 If IDCampo = "0" Then
-                    col.Cells("Stat").Value = My.Resources.Bak1_40x40
+                    fila.Cells("Stat").Value = My.Resources.Bak1_40x40
                 ElseIf IDCampo = "1" Then
-                    col.Cells("Stat").Value = My.Resources.CheckP
+                    fila.Cells("Stat").Value = My.Resources.CheckP
                 ElseIf IDCampo = "2" Then
-                    col.Cells("Stat").Value = My.Resources.Pdf1
+                    fila.Cells("Stat").Value = My.Resources.Pdf1
                 ElseIf IDCampo = "3" Then
-                    col.Cells("Stat").Value = My.Resources.XP
+                    fila.Cells("Stat").Value = My.Resources.XP
                 ElseIf IDCampo = "4" Then
-                    col.Cells("Stat").Value = My.Resources.LogoRecibo_20x20
+                    fila.Cells("Stat").Value = My.Resources.LogoRecibo_20x20
                 End If
             Next
         End If
@@ -349,8 +349,8 @@ Public Class Form1
     End Sub
 
     Private Sub TextBox1_KeyPress(sender As Object, e As KeyPressEventArgs) Handles TextBox1.KeyPress
-        ' 13 is Enter. Marking it handled stops the default key processing before the search runs.
-        If Asc(e.KeyChar) = 13 Then
+        ' Marking Enter handled stops the default key processing before the search runs.
+        If e.KeyChar = ControlChars.Cr Then
             e.Handled = True
             FiltrarMultiNom()
         End If
@@ -568,16 +568,16 @@ Public Class Form1
                             RutaBase = RutaBase & "\Nom_" & CodNom & "_Ficha_" & Ficha & ".pdf"
                             ' The report call returns either "Error|message" or a plain status
                             ' text. Only the first element decides the outcome.
-                            Dim testplitter() = Split(CrearReportReciboNom(DTN_MDT, CodNom, Ficha, RutaBase, DesNom, DesBD), "|")
-                            If testplitter(0) = "Error" Then
-                                LogStatusSync(testplitter(1))
+                            Dim PartesResultado() = Split(CrearReportReciboNom(DTN_MDT, CodNom, Ficha, RutaBase, DesNom, DesBD), "|")
+                            If PartesResultado(0) = "Error" Then
+                                LogStatusSync(PartesResultado(1))
                                 LogStatusSync(CambiarStatusTarea(CodTarea, 3))
                                 FilMail.Cells("Estatus").Value = 3
                                 FilMail.Cells("Stat").Value = My.Resources.XP
                                 DataMail.Refresh()
-                                CambiarComentTarea(CodTarea, Trim(testplitter(1)))
+                                CambiarComentTarea(CodTarea, Trim(PartesResultado(1)))
                             Else
-                                LogStatusSync(testplitter(0))
+                                LogStatusSync(PartesResultado(0))
                                 LogStatusSync(CambiarStatusTarea(CodTarea, 4))
                                 FilMail.Cells("Estatus").Value = 4
                                 FilMail.Cells("Stat").Value = My.Resources.LogoRecibo_20x20
@@ -668,16 +668,16 @@ Public Class Form1
                         LogStatusSync(mess)
 
                         RutaBase = RutaBase & "\Nom_" & CodNom & "_Ficha_" & Ficha & ".pdf"
-                        Dim testplitter() = Split(CrearReportReciboNom(DTN_MDT, CodNom, Ficha, RutaBase, DesNom, DesBD), "|")
-                        If testplitter(0) = "Error" Then
-                            LogStatusSync(testplitter(1))
+                        Dim PartesResultado() = Split(CrearReportReciboNom(DTN_MDT, CodNom, Ficha, RutaBase, DesNom, DesBD), "|")
+                        If PartesResultado(0) = "Error" Then
+                            LogStatusSync(PartesResultado(1))
                             LogStatusSync(CambiarStatusTarea(CodTarea, 3))
                             FilMail.Cells("Estatus").Value = 3
                             FilMail.Cells("Stat").Value = My.Resources.XP
                             DataMail.Refresh()
-                            CambiarComentTarea(CodTarea, Trim(testplitter(1)))
+                            CambiarComentTarea(CodTarea, Trim(PartesResultado(1)))
                         Else
-                            LogStatusSync(testplitter(0))
+                            LogStatusSync(PartesResultado(0))
                             LogStatusSync(CambiarStatusTarea(CodTarea, 4))
                             FilMail.Cells("Estatus").Value = 4
                             FilMail.Cells("Stat").Value = My.Resources.LogoRecibo_20x20
@@ -746,10 +746,10 @@ Public Class Form1
             Dim RutaLogs = Application.StartupPath & "\LogTareas\"
             My.Computer.FileSystem.CreateDirectory(RutaLogs)
             ' One file is written per save, named down to the second.
-            Dim Arhivonom = "Ult_Tarea_" & Format(Now, "dd-MM-yyyy_HH-mm-ss") & ".txt"
+            Dim ArchivoNom = "Ult_Tarea_" & Format(Now, "dd-MM-yyyy_HH-mm-ss") & ".txt"
 
 
-            Dim Archivo As String = RutaLogs & Arhivonom
+            Dim Archivo As String = RutaLogs & ArchivoNom
             Dim escrit As New StreamWriter(Archivo)
             escrit.Write(RichTextBox1.Text)
             escrit.Close()
