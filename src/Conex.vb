@@ -92,7 +92,6 @@ Module Conex
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error al crear directorio de conexiones", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
-        C = "|"
 
     End Sub
 
@@ -302,7 +301,7 @@ Module Conex
                     If j <= tabla.Columns.Count - 1 Then
                         fila(j) = Desencriptar(lineas(i).Split(New Char() {"|"c})(j))
                     Else
-                        Throw New Exception("El número de columnas en fila " & i + 0 & "es mayor que la cantidad de columnas en el encabezado.")
+                        Throw New Exception("El número de columnas en fila " & i & "es mayor que la cantidad de columnas en el encabezado.")
                     End If
                 Next
                 tabla.Rows.Add(fila)
@@ -578,7 +577,6 @@ Module Conex
                     Dim Data As SqlClient.SqlDataReader
                     Data = sqlCcta2.ExecuteReader
                     If Data.Read Then
-                        CadenaNom = CadenaNom
                         Licen = Data.Item("LICSERIAL").ToString
 
                     Else

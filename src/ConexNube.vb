@@ -132,10 +132,9 @@ Module ConexNube
     Public Function ExisteCliente(ByRef LicSaint_F As String) As Integer
         ConexMysql()
         Dim ID_Client As Integer = 0
-        Dim LicenSaint As String = LicSaint_F
         Dim SQLString = "SELECT COUNT(ID_Client) ID_Client FROM DMXCLIENT WHERE ID_Client = @ID_Client"
         Dim Cmd As New MySqlCommand(SQLString, cnnMysql)
-        Cmd.Parameters.AddWithValue("@ID_Client", LicenSaint)
+        Cmd.Parameters.AddWithValue("@ID_Client", LicSaint_F)
         Try
             Dim dr As MySqlDataReader = Cmd.ExecuteReader()
             If dr.Read = True Then

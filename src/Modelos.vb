@@ -44,9 +44,9 @@ FROM swnomtip WHERE CODTIP <> '999999'")
             Dim RespAMostrar As String = ""
             Dim FilePath As String = Application.StartupPath & "\sistemas.ini"
 
-            Dim fileStream As String = String.Empty
+            Dim contenido As String = String.Empty
             If File.Exists(FilePath) Then
-                fileStream = File.ReadAllText(FilePath)
+                contenido = File.ReadAllText(FilePath)
             Else
                 ' A missing file gives an empty string, not Nothing.
                 Return RespAMostrar
@@ -54,12 +54,12 @@ FROM swnomtip WHERE CODTIP <> '999999'")
 
             ' Lines are split on Environment.NewLine (CRLF). A file with LF-only line endings is
             ' read as one single line.
-            Dim lines As String() = fileStream.Split(New String() {Environment.NewLine}, StringSplitOptions.None)
+            Dim lines As String() = contenido.Split(New String() {Environment.NewLine}, StringSplitOptions.None)
             Dim partes() As String
             For i As Integer = 0 To lines.Length() - 1
                 ' The line is split at every "=", and only the second piece is taken. A value that
                 ' itself contains "=" is cut at its first "=".
-                partes = Split(lines(i).ToString, "=")
+                partes = Split(lines(i), "=")
                 ' Keys match exactly: case counts and spaces are not trimmed. If a key appears
                 ' more than once, the last line wins.
                 If Campo_F = partes(0) Then
